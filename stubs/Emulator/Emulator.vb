@@ -30,8 +30,8 @@ Module Emulator
         SynchronizationContext.SetSynchronizationContext(New UIThreadContext)
         Dim frame As PhoneApplicationFrame = New WebDict.App().RootVisual
         Dim manifest = XElement.Load(GetType(WebDict.App).Assembly.GetManifestResourceStream("WMAppManifest.xml"))
-        Dim task = manifest.Descendants().First(Function(e) e.Name.LocalName = "DefaultTask")
-        frame.NavigationService.Navigate(New Uri("/" & task.Attribute("NavigationPage").Value, UriKind.Relative))
+        Dim defaultTask = manifest.Descendants().First(Function(e) e.Name.LocalName = "DefaultTask")
+        frame.NavigationService.Navigate(New Uri("/" & defaultTask.Attribute("NavigationPage").Value, UriKind.Relative))
         ' Commands are read on a thread of their own, so the phone runs on while wait sleeps.
         Dim reader As New Thread(
             Sub()

@@ -133,10 +133,10 @@ Namespace System.Windows
             Next
             For Each child In xaml.Elements()
                 Dim parts = child.Name.LocalName.Split("."c)
+                Dim [property] = If(parts.Length = 2, type.GetProperty(parts(1)), Nothing)
                 If parts.Length = 1 Then
                     CType(target, FrameworkElement).Children.Add(Create(child, page))
-                ElseIf type.GetProperty(parts(1)) IsNot Nothing Then
-                    Dim [property] = type.GetProperty(parts(1))
+                ElseIf [property] IsNot Nothing Then
                     For Each item In child.Elements()
                         If TypeOf [property].GetValue(target) Is IList Then
                             CType([property].GetValue(target), IList).Add(Create(item, page))
