@@ -1,6 +1,5 @@
 ' Stands in for the Windows Phone platform: Silverlight's System.Windows, with its controls, input and
 ' navigation. Application.LoadComponent reads a page's embedded XAML into these elements.
-Imports System.Reflection
 Imports System.Windows.Input
 Imports System.Windows.Navigation
 Imports Microsoft.Phone.Controls
@@ -137,9 +136,10 @@ Namespace System.Windows
                 If parts.Length = 1 Then
                     CType(target, FrameworkElement).Children.Add(Create(child, page))
                 ElseIf [property] IsNot Nothing Then
+                    Dim list = TryCast([property].GetValue(target), IList)
                     For Each item In child.Elements()
-                        If TypeOf [property].GetValue(target) Is IList Then
-                            CType([property].GetValue(target), IList).Add(Create(item, page))
+                        If list IsNot Nothing Then
+                            list.Add(Create(item, page))
                         Else
                             [property].SetValue(target, Create(item, page))
                         End If
