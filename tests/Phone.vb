@@ -3,12 +3,18 @@ Imports System.IO
 ' A phone of the test's own: the emulator started as a process, with an isolated store of its own.
 Public Class Phone
     ReadOnly home As String = Directory.CreateTempSubdirectory("webdict").FullName
+    ' The address the app's web requests go through as .NET's HTTP proxy; none by default.
+    Public Proxy As String
 
     ' Starts the app, types the commands as a user would and returns what the emulator printed.
     Public Function Run(ParamArray commands As String()) As String
         Dim start As New ProcessStartInfo("dotnet", Path.Combine(AppContext.BaseDirectory, "Emulator.dll")) With {
             .RedirectStandardInput = True, .RedirectStandardOutput = True}
         start.Environment("XDG_DATA_HOME") = home
+        If Proxy IsNot Nothing Then
+            start.Environment("http_proxy") = Proxy
+            start.Environment("no_proxy") = "127.0.0.1,localhost"
+        End If
         Using emulator = Process.Start(start)
             emulator.StandardInput.Write(String.Join(vbLf, commands) & vbLf)
             emulator.StandardInput.Close()
