@@ -18,10 +18,13 @@ Partial Public Class ImportsPage
     Public Sub New()
         InitializeComponent()
 
-        ' Background transfers download into /shared/transfers, so the folder is recreated each
-        ' time the page is constructed.
+        ' Background transfers download into /shared/transfers, so the folder is emptied and
+        ' recreated each time the page is constructed.
         Using myIsolatedStorage As IsolatedStorageFile = IsolatedStorageFile.GetUserStoreForApplication()
             If (myIsolatedStorage.DirectoryExists("/shared/transfers")) Then
+                For Each leftover In myIsolatedStorage.GetFileNames("shared/transfers/*")
+                    myIsolatedStorage.DeleteFile("shared/transfers/" + leftover)
+                Next
                 myIsolatedStorage.DeleteDirectory("/shared/transfers")
                 myIsolatedStorage.CreateDirectory("/shared/transfers")
             Else
@@ -66,10 +69,12 @@ Partial Public Class ImportsPage
 
         Using reader As Stream = e.Result
             Using sr As New StreamReader(reader)
-                ' Every line, blank ones included, is taken as one URL.
+                ' Every line but a blank one is taken as one URL.
                 Do While sr.Peek() >= 0 ' this processes the entire text file
                     Dim newLine As String = sr.ReadLine()
-                    urls.Add(newLine)
+                    If newLine <> "" Then
+                        urls.Add(newLine)
+                    End If
                 Loop
             End Using
         End Using
@@ -149,6 +154,10 @@ Partial Public Class ImportsPage
                     Using myIsolatedStorage As IsolatedStorageFile = IsolatedStorageFile.GetUserStoreForApplication()
                         If (myIsolatedStorage.DirectoryExists("/TTS/" + SubDir) = False) Then
                             myIsolatedStorage.CreateDirectory("/TTS/" + SubDir)
+                        End If
+                        ' A file imported before is replaced.
+                        If myIsolatedStorage.FileExists("TTS/" + SubDir + "/" + FileName) Then
+                            myIsolatedStorage.DeleteFile("TTS/" + SubDir + "/" + FileName)
                         End If
                         myIsolatedStorage.MoveFile(transfer.DownloadLocation.OriginalString, "TTS/" + SubDir + "/" + FileName)
                     End Using

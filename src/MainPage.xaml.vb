@@ -16,8 +16,8 @@ Partial Public Class MainPage
     Inherits PhoneApplicationPage
 
     ''' <summary>
-    ''' Completion handlers save under this field's value when the response arrives, not the text
-    ''' the request was sent with.
+    ''' The phrase of the entry being shown. Each request carries the phrase it was sent with, and
+    ''' the completion handlers ignore a response for any other phrase.
     ''' </summary>
     Private Phrase As String
     Private Sound As Microsoft.Xna.Framework.Audio.SoundEffect
@@ -74,12 +74,12 @@ Partial Public Class MainPage
 
         Me.Progressbar1.IsIndeterminate = True
 
-        Dim URL As String = "http://fanyi.youdao.com/fanyiapi.do?keyfrom=YOUR_KEYFROM&key=YOUR_API_KEY&type=data&doctype=xml&version=1.1&q=" + Phrase
+        Dim URL As String = "http://fanyi.youdao.com/fanyiapi.do?keyfrom=YOUR_KEYFROM&key=YOUR_API_KEY&type=data&doctype=xml&version=1.1&q=" + Uri.EscapeDataString(Phrase)
         Dim wc As New WebClient
         AddHandler wc.OpenReadCompleted, AddressOf wc_OpenReadCompleted
         If System.Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable Then
 
-            wc.OpenReadAsync(New Uri(URL))
+            wc.OpenReadAsync(New Uri(URL), Phrase)
         Else
 
             ' Reached only after a history miss, which is why the message mentions history.
@@ -88,8 +88,11 @@ Partial Public Class MainPage
     End Sub
 
     Private Sub wc_OpenReadCompleted(ByVal sender As Object, ByVal e As OpenReadCompletedEventArgs)
-        ' Progress is stopped before the error check so it also ends on failure.
+        ' Progress is stopped before the checks so it also ends on failure.
         Me.Progressbar1.IsIndeterminate = False
+        If e.UserState <> Phrase Then
+            Exit Sub
+        End If
 
         If e.Error IsNot Nothing Then
             OutPutTextBlock.Text = e.Error.Message
@@ -239,8 +242,8 @@ Partial Public Class MainPage
                 Dim intCount As Integer = 1
 
                 ' Each tick speaks one more word. With three words, the second plays about 1.2
-                ' seconds after the first and the third 1.2 seconds later; ticks after the last
-                ' word do nothing.
+                ' seconds after the first and the third 1.2 seconds later; the tick after the last
+                ' word stops the timer.
                 AddHandler timer.Update, Sub(s2 As Object, e2 As GameTimerEventArgs)
 
                                              ' XNA sound outside a game loop needs
@@ -257,6 +260,8 @@ Partial Public Class MainPage
 
                                                  End If
                                                  intCount += 1
+                                             Else
+                                                 timer.Stop()
                                              End If
                                          End Sub
             End If
@@ -302,6 +307,7 @@ Partial Public Class MainPage
         ListBox1.Visibility = Windows.Visibility.Collapsed
         ContentPanel.Visibility = Visibility.Visible
         Dim phrase As String = SearchBox.Text.Trim(" ")
+        Me.Phrase = phrase
         Using store As IsolatedStorageFile = IsolatedStorageFile.GetUserStoreForApplication()
 
             If store.FileExists("History/" + phrase + ".txt") Then
@@ -411,11 +417,11 @@ Partial Public Class MainPage
 
     'Web service to get sample sentences.
     Private Sub LoadSampleSentences(ByVal Phrase As String)
-        Dim URL As String = "http://fy.webxml.com.cn/webservices/EnglishChinese.asmx/TranslatorSentenceString?wordKey=" + Phrase
+        Dim URL As String = "http://fy.webxml.com.cn/webservices/EnglishChinese.asmx/TranslatorSentenceString?wordKey=" + Uri.EscapeDataString(Phrase)
         Dim wc2 As New WebClient
         AddHandler wc2.OpenReadCompleted, AddressOf wc2_OpenReadCompleted
         If System.Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable Then
-            wc2.OpenReadAsync(New Uri(URL))
+            wc2.OpenReadAsync(New Uri(URL), Phrase)
             Me.Progressbar1.IsIndeterminate = True
         Else
             MessageBox.Show("没有网络连接。")
@@ -423,6 +429,10 @@ Partial Public Class MainPage
     End Sub
 
     Private Sub wc2_OpenReadCompleted(ByVal sender As Object, ByVal e As OpenReadCompletedEventArgs)
+        Progressbar1.IsIndeterminate = False
+        If e.UserState <> Phrase Then
+            Exit Sub
+        End If
         If e.Error IsNot Nothing Then
             OutPutTextBlock.Text = e.Error.Message
             Exit Sub
@@ -445,7 +455,6 @@ Partial Public Class MainPage
             Next
         End Using
 
-        Progressbar1.IsIndeterminate = False
         ' Layout is updated first so the scroll offset applies to the extended text.
         Me.UpdateLayout()
         OutPutScrollViewer.ScrollToVerticalOffset(300)

@@ -20,11 +20,13 @@ Public Class WebTests
         Dim apple = "OutPutTextBlock: 基本释义" & vbLf & "apple [ˈæpəl]" & vbLf & "n. 苹果" & vbLf & vbLf &
                     "网络释义" & vbLf & "apple pie: 苹果派; " & vbLf & "apple tree: 苹果树; "
         Dim book = "OutPutTextBlock: 基本释义" & vbLf & "book [bʊk]" & vbLf & "n. 书" & vbLf & "v. 预订"
-        Dim commands = {"type SearchBox apple", "tap 查询", "wait 1", "show", "type SearchBox book", "key SearchBox Enter", "wait 1", "show"}
+        ' The lookup of "word" is left for "apple" before its answer comes.
+        Dim commands = {"type SearchBox word", "tap 查询", "type SearchBox apple", "tap 查询", "wait 1", "show",
+                        "type SearchBox book", "key SearchBox Enter", "wait 1", "show"}
         Dim shown = phone.Run(commands).Split("ApplicationBar:")
         Assert.Contains(apple, shown(0))
         Assert.Contains(book, shown(1))
-        Assert.True(File.Exists(History("apple")))
+        Assert.DoesNotContain("单词", shown(0) & File.ReadAllText(History("apple")))
         phone.Proxy = WebStandIn.Down
         shown = phone.Run(commands).Split("ApplicationBar:")
         Assert.Contains(apple, shown(0))
@@ -44,8 +46,11 @@ Public Class WebTests
 
     <Fact>
     Public Sub ImportFilesEachListedRecordingAndPlaysItAfter()
-        Dim output = phone.Run("tap 导入发音", "type TextBox1 127.0.0.1", "type TextBox2 " & web.Port, "tap 开始导入", "wait 2", "show",
-                               "back", "type SearchBox apple", "tap 发音")
+        ' A download left from an earlier run, and the folder imported twice.
+        Directory.CreateDirectory(Path.Combine(phone.Store(), "shared", "transfers"))
+        File.WriteAllText(Path.Combine(phone.Store(), "shared", "transfers", "apple.wav"), "")
+        Dim output = phone.Run("tap 导入发音", "type TextBox1 127.0.0.1", "type TextBox2 " & web.Port, "tap 开始导入", "wait 2",
+                               "tap 开始导入", "wait 2", "show", "back", "type SearchBox apple", "tap 发音")
         Assert.Contains("FileCountTextBlock: 2" & vbLf & "TextBlock6: 2", output)
         Assert.Contains("[SoundEffect] 0.50 s, 8000 Hz", output)
         Assert.True(File.Exists(Path.Combine(phone.Store(), "TTS", "b", "book.wav")))

@@ -17,13 +17,19 @@ Namespace Microsoft.Xna.Framework
     Public Class GameTimer
         Public Property UpdateInterval As TimeSpan
         Public Event Update As EventHandler(Of GameTimerEventArgs)
+        Private running As Boolean
 
-        ' Raises Update once each interval on the thread that started it, while the program runs.
+        ' Raises Update once each interval on the thread that started it, until Stop.
         Public Async Sub Start()
+            running = True
             Do
                 Await Task.Delay(UpdateInterval)
                 RaiseEvent Update(Me, New GameTimerEventArgs)
-            Loop
+            Loop While running
+        End Sub
+
+        Public Sub [Stop]()
+            running = False
         End Sub
     End Class
 
