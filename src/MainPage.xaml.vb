@@ -144,14 +144,13 @@ Partial Public Class MainPage
                 End Select
             Next
         End Using
-        ' Phrase and phrase name the same field, since Visual Basic ignores case. The delete must
-        ' come before SaveEntry, which leaves an existing file untouched.
-        If phrase <> "" And OutPutTextBlock.Text <> "" Then
+        ' The delete must come before SaveEntry, which leaves an existing file untouched.
+        If Phrase <> "" And OutPutTextBlock.Text <> "" Then
             Using store As IsolatedStorageFile = System.IO.IsolatedStorage.IsolatedStorageFile.GetUserStoreForApplication()
-                If store.FileExists("History/" + phrase + ".txt") Then
+                If store.FileExists("History/" + Phrase + ".txt") Then
                     store.DeleteFile("History/" + Phrase + ".txt")
                 End If
-                SaveEntry(phrase, OutPutTextBlock.Text)
+                SaveEntry(Phrase, OutPutTextBlock.Text)
             End Using
 
         End If
@@ -205,10 +204,10 @@ Partial Public Class MainPage
             Dim timer As New GameTimer
             timer.UpdateInterval = TimeSpan.FromSeconds(1.2)
             Dim words As String()
-            Dim vesk As String = SearchBox.Text.Trim(" ")
+            Dim trimmedtext As String = SearchBox.Text.Trim(" ")
             ' Splits on space, comma, period, colon and tab. Empty pieces from adjacent separators
             ' are dropped below.
-            words = vesk.Split(New Char() {" ", CChar(","), CChar("."), CChar(":"), CChar(Chr(9))})
+            words = trimmedtext.Split(New Char() {" ", CChar(","), CChar("."), CChar(":"), CChar(Chr(9))})
             Dim wordlist As New List(Of String)
             Dim w As String
             For Each w In words
@@ -223,8 +222,8 @@ Partial Public Class MainPage
                 Dim currentword As String = wordlist(0)
                 ' Only words starting with a letter are spoken, so the first character can serve
                 ' as the folder name in SpeakWord.
-                Dim ws As Char = currentword(0)
-                If Char.IsLetter(ws) Then
+                Dim firstchar As Char = currentword(0)
+                If Char.IsLetter(firstchar) Then
                     SpeakWord(currentword)
                 Else
                     MessageBox.Show(SearchBox.Text & "$%^&*^%^$^&#@#!@#$%^&$%#" + vbCrLf + "你喜欢这么玩儿？")
@@ -232,8 +231,8 @@ Partial Public Class MainPage
             Else
                 timer.Start()
                 Dim currentword As String = wordlist(0)
-                Dim ws As Char = currentword(0)
-                If Char.IsLetter(ws) Then
+                Dim firstchar As Char = currentword(0)
+                If Char.IsLetter(firstchar) Then
                     SpeakWord(currentword)
                 Else
                     MessageBox.Show(SearchBox.Text & "$%^&*^%^$^&#@#!@#$%^&$%#" + vbCrLf + "你喜欢这样玩？")
@@ -252,8 +251,8 @@ Partial Public Class MainPage
                                              If intCount < NumWords Then
 
                                                  currentword = wordlist(intCount)
-                                                 ws = currentword(0)
-                                                 If Char.IsLetter(ws) Then
+                                                 firstchar = currentword(0)
+                                                 If Char.IsLetter(firstchar) Then
                                                      SpeakWord(currentword)
                                                  Else
                                                      MessageBox.Show(SearchBox.Text & "$%^&*^%^$^&#@#!@#$%^&$%#" + vbCrLf + "Do you like this?")
@@ -405,7 +404,7 @@ Partial Public Class MainPage
             If OutPutTextBlock.Text.IndexOf("例句:") = -1 Then
                 Phrase = SearchBox.Text.Trim(" ")
                 If Phrase <> "" Then
-                    LoadSampleSentences(phrase)
+                    LoadSampleSentences(Phrase)
                 Else
                     MessageBox.Show("你想查什么呀？")
                 End If
@@ -460,12 +459,12 @@ Partial Public Class MainPage
         OutPutScrollViewer.ScrollToVerticalOffset(300)
         ' The saved text is the whole output, meanings plus appended sentences, so this entry
         ' replaces the one written after the lookup.
-        If phrase <> "" And OutPutTextBlock.Text <> "" Then
+        If Phrase <> "" And OutPutTextBlock.Text <> "" Then
             Using store As IsolatedStorageFile = System.IO.IsolatedStorage.IsolatedStorageFile.GetUserStoreForApplication()
-                If store.FileExists("History/" + phrase + ".txt") Then
+                If store.FileExists("History/" + Phrase + ".txt") Then
                     store.DeleteFile("History/" + Phrase + ".txt")
                 End If
-                SaveEntry(phrase, OutPutTextBlock.Text)
+                SaveEntry(Phrase, OutPutTextBlock.Text)
 
             End Using
         End If
