@@ -4,7 +4,6 @@ Imports System.IO
 Imports System.Windows
 Imports Microsoft.Phone.Controls
 Imports System.Net
-Imports System.Windows.Resources
 
 Partial Public Class ImportsPage
     Inherits PhoneApplicationPage

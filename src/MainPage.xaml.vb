@@ -1,7 +1,6 @@
 Imports Microsoft.Phone.Controls
 Imports System.IO.IsolatedStorage
 Imports System.IO
-Imports Microsoft.Phone.Tasks
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Audio
 Imports System.Net.NetworkInformation
@@ -37,8 +36,7 @@ Partial Public Class MainPage
         ' On start, the first listed entry is shown from history.
         If ListBox1.Items.Count > 0 Then
             ListBox1.SelectedIndex = 0
-            Dim sourcetextblock As New TextBlock
-            sourcetextblock = ListBox1.SelectedItem
+            Dim sourcetextblock As TextBlock = ListBox1.SelectedItem
             SearchBox.Text = sourcetextblock.Text
             TryGetHistory()
 
@@ -101,7 +99,7 @@ Partial Public Class MainPage
 
         Using response As IO.Stream = e.Result
             Dim rs = XElement.Load(response)
-            For Each xelm In From el In rs.Elements Select el
+            For Each xelm In rs.Elements
                 Select Case xelm.Name
                     Case "ErrorCode"
                         ' A nonzero code only shows a message. The remaining elements are still
@@ -114,7 +112,7 @@ Partial Public Class MainPage
                         ' Machine translation is shown only for multi-word input. Single words
                         ' rely on the basic and web sections.
                         If Not IsOneWord(Phrase) Then
-                            OutPutTextBlock.Text += "机器翻译: " & xelm.Value.ToString & vbCrLf
+                            OutPutTextBlock.Text += "机器翻译: " & xelm.Value & vbCrLf
                         End If
                     Case "basic"
                         If IsOneWord(Phrase) Then
@@ -122,23 +120,23 @@ Partial Public Class MainPage
                         Else
                             OutPutTextBlock.Text += vbCrLf & "基本释义" & vbCrLf
                         End If
-                        For Each xelm2 In From el2 In xelm.Elements Select el2
+                        For Each xelm2 In xelm.Elements
                             Select Case xelm2.Name
                                 Case "phonetic"
-                                    OutPutTextBlock.Text = OutPutTextBlock.Text + Phrase + " [" + xelm2.Value.ToString + "]" + vbCrLf
+                                    OutPutTextBlock.Text = OutPutTextBlock.Text + Phrase + " [" + xelm2.Value + "]" + vbCrLf
                                 Case "explains"
-                                    For Each el3 In From el In xelm2.Elements Select el
-                                        OutPutTextBlock.Text += el3.Value.ToString & vbCrLf
+                                    For Each el3 In xelm2.Elements
+                                        OutPutTextBlock.Text += el3.Value & vbCrLf
                                     Next
                             End Select
                         Next
                     Case "web"
                         OutPutTextBlock.Text += vbCrLf & "网络释义"
-                        For Each xelm3 In From el3 In xelm.Elements Select el3
+                        For Each xelm3 In xelm.Elements
                             ' Value on the axis result reads the text of the first key element.
-                            OutPutTextBlock.Text += vbCrLf & xelm3.Elements("key").Value.ToString + ": "
-                            For Each el4 As XElement In From el In xelm3.Elements("value").Elements Select el
-                                OutPutTextBlock.Text += el4.Value.ToString + "; "
+                            OutPutTextBlock.Text += vbCrLf & xelm3.Elements("key").Value + ": "
+                            For Each el4 As XElement In xelm3.Elements("value").Elements
+                                OutPutTextBlock.Text += el4.Value + "; "
                             Next
                         Next
                 End Select
@@ -207,7 +205,7 @@ Partial Public Class MainPage
             Dim trimmedtext As String = SearchBox.Text.Trim(" ")
             ' Splits on space, comma, period, colon and tab. Empty pieces from adjacent separators
             ' are dropped below.
-            words = trimmedtext.Split(New Char() {" ", CChar(","), CChar("."), CChar(":"), CChar(Chr(9))})
+            words = trimmedtext.Split(New Char() {" "c, ","c, "."c, ":"c, ControlChars.Tab})
             Dim wordlist As New List(Of String)
             Dim w As String
             For Each w In words
@@ -277,8 +275,7 @@ Partial Public Class MainPage
             ' TTS/a/apple.wav; a missing file plays nothing and shows no message.
             Dim filename As String = "TTS/" + Phrase(0) + "/" + Phrase + ".wav"
             If store.FileExists(filename) Then
-                Dim s As IsolatedStorageFileStream = store.OpenFile(filename, FileMode.Open)
-                Using s
+                Using s As IsolatedStorageFileStream = store.OpenFile(filename, FileMode.Open)
                     Sound = SoundEffect.FromStream(s)
 
                     Microsoft.Xna.Framework.FrameworkDispatcher.Update()
@@ -313,8 +310,7 @@ Partial Public Class MainPage
                 OutPutTextBlock.Text = ""
                 Try
                     Using reader As StreamReader = New StreamReader(store.OpenFile("History/" + phrase + ".txt", FileMode.Open, FileAccess.Read))
-                        Dim Result As String = reader.ReadToEnd()
-                        OutPutTextBlock.Text += Result
+                        OutPutTextBlock.Text += reader.ReadToEnd()
                     End Using
                     OutPutScrollViewer.Focus()
                 Catch i As IsolatedStorageException
@@ -353,7 +349,7 @@ Partial Public Class MainPage
                 ' backwards. With 45 files, that is indices 44 down to 15.
                 For i As Integer = 1 To 30
                     If NumberOfFiles >= i Then
-                        Dim current As String = filenames.GetValue(NumberOfFiles - i)
+                        Dim current As String = filenames(NumberOfFiles - i)
                         ' Every ".txt" is removed, not only the suffix. The shown text is later
                         ' used to rebuild the file name for loading and deleting.
                         current = current.Replace(".txt", "")
@@ -439,8 +435,8 @@ Partial Public Class MainPage
         Dim num As Integer = 1
         Using response As IO.Stream = e.Result
             Dim rs = XElement.Load(response)
-            For Each xelm In From el2 In rs.Elements Select el2
-                Dim v2 As String = xelm.Value.ToString()
+            For Each xelm In rs.Elements
+                Dim v2 As String = xelm.Value
                 ' A "|" inside a sentence becomes a space before HTML entities are decoded.
                 v2 = v2.Replace("|", " ")
                 If num = 1 Then
@@ -474,8 +470,7 @@ Partial Public Class MainPage
     ''' </summary>
     Private Sub ListBox1_Tap(ByVal sender As System.Object, ByVal e As System.Windows.Input.GestureEventArgs) Handles ListBox1.Tap
         If ListBox1.SelectedIndex <> -1 Then
-            Dim FromListboxTextblock As New TextBlock
-            FromListboxTextblock = ListBox1.SelectedItem
+            Dim FromListboxTextblock As TextBlock = ListBox1.SelectedItem
             SearchBox.Text = FromListboxTextblock.Text
         Else
             MessageBox.Show("双击一个词条来查看释义。")
@@ -483,8 +478,7 @@ Partial Public Class MainPage
     End Sub
     Private Sub DeleteListBoxSelectedItem()
         If ListBox1.SelectedIndex <> -1 Then
-            Dim FromListboxTextblock As New TextBlock
-            FromListboxTextblock = ListBox1.SelectedItem
+            Dim FromListboxTextblock As TextBlock = ListBox1.SelectedItem
             Dim phrase As String = FromListboxTextblock.Text
             Using store As IsolatedStorageFile = System.IO.IsolatedStorage.IsolatedStorageFile.GetUserStoreForApplication()
                 If store.FileExists("History/" + phrase + ".txt") Then
@@ -502,8 +496,7 @@ Partial Public Class MainPage
 
     Private Sub ListBox1_DoubleTap(ByVal sender As System.Object, ByVal e As System.Windows.Input.GestureEventArgs) Handles ListBox1.DoubleTap
         If ListBox1.SelectedIndex <> -1 Then
-            Dim FromListboxTextblock As New TextBlock
-            FromListboxTextblock = ListBox1.SelectedItem
+            Dim FromListboxTextblock As TextBlock = ListBox1.SelectedItem
             SearchBox.Text = FromListboxTextblock.Text
             TryGetHistory()
             ListBox1.Visibility = Windows.Visibility.Collapsed
