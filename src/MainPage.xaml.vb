@@ -134,7 +134,7 @@ Partial Public Class MainPage
                         OutPutTextBlock.Text += vbCrLf & "网络释义"
                         For Each xelm3 In xelm.Elements
                             ' Value on the axis result reads the text of the first key element.
-                            OutPutTextBlock.Text += vbCrLf & xelm3.Elements("key").Value + ": "
+                            OutPutTextBlock.Text += vbCrLf & xelm3.Elements("key").Value.ToString + ": "
                             For Each el4 As XElement In xelm3.Elements("value").Elements
                                 OutPutTextBlock.Text += el4.Value + "; "
                             Next
